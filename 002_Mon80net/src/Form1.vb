@@ -61,17 +61,17 @@ Public Class Form1
 
   Private Sub DRV_ComErr(ByVal Evt As SCD80_Rd_Wr_Blk_sng.PLC_Drv.E_ComEvt) Handles DRV.ComErr
     Select Case Evt
-      Case SCD80_Rd_Wr_Blk_sng.PLC_Drv.E_ComEvt.ComMalRx
+      Case SCD80_Rd_Wr_Blk_sng.PLC_Drv.E_ComEvt.ErrChk
         lbMsg.Text = "Mal check sum"
-      Case SCD80_Rd_Wr_Blk_sng.PLC_Drv.E_ComEvt.ComNoRx
+      Case SCD80_Rd_Wr_Blk_sng.PLC_Drv.E_ComEvt.ErrRx
         lbMsg.Text = "Error datos recibidos"
-      Case SCD80_Rd_Wr_Blk_sng.PLC_Drv.E_ComEvt.ComOk
+      Case SCD80_Rd_Wr_Blk_sng.PLC_Drv.E_ComEvt.NADA
         lbMsg.Text = ""
-      Case SCD80_Rd_Wr_Blk_sng.PLC_Drv.E_ComEvt.ComPtoCerrado
+      Case SCD80_Rd_Wr_Blk_sng.PLC_Drv.E_ComEvt.PuertoCerrado
         lbMsg.Text = "Puerto cerrado"
-      Case SCD80_Rd_Wr_Blk_sng.PLC_Drv.E_ComEvt.ComTOut
+      Case SCD80_Rd_Wr_Blk_sng.PLC_Drv.E_ComEvt.TimeOut
         lbMsg.Text = "Time out"
-      Case SCD80_Rd_Wr_Blk_sng.PLC_Drv.E_ComEvt.ComTxNoRecibido
+      Case SCD80_Rd_Wr_Blk_sng.PLC_Drv.E_ComEvt.TxErr
         lbMsg.Text = "Transmisión mal recibida"
     End Select
     Try

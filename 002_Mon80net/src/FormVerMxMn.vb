@@ -1,0 +1,3 @@
+Public Class FormVerMxMn
+
+End Class
