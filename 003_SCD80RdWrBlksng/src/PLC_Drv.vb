@@ -142,9 +142,6 @@ Public Class PLC_Drv
             .Interval = ToutTx
             .Start()
         End With
-        ' Gap after a partial frame before it is analysed, half the full timeout (37.5 ms in the
-        ' example above).
-        tmrByte.Interval = ToutTx / 2
 
     End Sub
 
@@ -356,6 +353,10 @@ Public Class PLC_Drv
             tmrTOut.Stop()
             AnaRx()
         Else
+            ' Gap after a partial frame before it is analysed, half the full timeout (37.5 ms in the
+            ' example of SendPLC). Set here, as setting Interval starts again a one-shot timer that
+            ' has run before.
+            tmrByte.Interval = tmrTOut.Interval / 2
             tmrByte.Start()
 
         End If

@@ -1,0 +1,57 @@
+#!/usr/bin/env bash
+# Builds and runs the SCD80 tools under Mono.  Usage: bash run.sh test | start | fennovik ARGS | com80 ARGS
+set -euo pipefail
+cd "$(dirname "$0")"
+root=$PWD
+export MONO_IOMAP=all DOTNET_CLI_TELEMETRY_OPTOUT=1 DOTNET_NOLOGO=1
+
+deps() {
+  if ! command -v mono >/dev/null || ! command -v xvfb-run >/dev/null || ! command -v gcc >/dev/null \
+     || ! ls /usr/lib/libgdiplus.so* >/dev/null 2>&1; then
+    apt-get update
+    DEBIAN_FRONTEND=noninteractive apt-get install -y mono-complete xvfb xauth libgdiplus gcc libc6-dev
+  fi
+}
+
+build() {
+  mkdir -p stubs/bin
+  gcc -O2 -Wall -o stubs/bin/plc80 stubs/plc80.c
+  gcc -O2 -Wall -shared -fPIC -o stubs/bin/libptyioctl.so stubs/ptyioctl.c -ldl
+  gcc -O2 -Wall -shared -fPIC -o stubs/bin/libkernel32.so stubs/kernel32.c
+  dotnet build SCD80.slnx -nologo -v q -clp:ErrorsOnly
+}
+
+# Runs a program under Mono with the pseudo-terminal library preloaded, in a window under Xvfb
+# when there is no display.
+monorun() {
+  if [ -z "${DISPLAY:-}" ]; then set -- xvfb-run -a -s "-screen 0 1280x1024x24" "$@"; fi
+  LD_PRELOAD=$root/stubs/bin/libptyioctl.so "$@"
+}
+
+case "${1:-}" in
+  test)
+    deps
+    build
+    runner=$(ls "$(dotnet nuget locals global-packages -l | sed 's/^[^:]*: //')"nunit.consolerunner/3.16.3/tools/nunit3-console.exe)
+    cd tests/bin/Debug/net48
+    set +e
+    monorun mono "$runner" Pruebas.dll --noresult --labels=Before | tee /tmp/pruebas.log
+    rc=${PIPESTATUS[0]}
+    set -e
+    sed -n 's/^ *Test Count: [0-9]*, Passed: \([0-9]*\), Failed: \([0-9]*\).*/\1 passed, \2 failed/p' /tmp/pruebas.log
+    exit "$rc"
+    ;;
+  start)
+    deps
+    build
+    cd 002_Mon80net/src/bin/Debug/net48
+    "$root/stubs/bin/plc80" 3 &
+    plc=$!
+    trap 'kill $plc' EXIT
+    monorun mono Mon80net.exe
+    ;;
+  *)
+    echo "usage: bash run.sh test | start | fennovik ARGS | com80 ARGS" >&2
+    exit 2
+    ;;
+esac
