@@ -396,7 +396,7 @@ Public Class FormBlkMon
         If Not IsNumeric(newD) Then Exit Sub
         ' Rounds down to the start of a 16-address block, e.g. 37 gives 32. Empty or non-numeric
         ' input is ignored.
-        Dim D As Integer = CInt(newD) \ 16 * 16
+        Dim D As Integer = (CInt(newD) \ 16) * 16
         nmDir.Value = D
         Equ2Grid(D)
         NewDirMNG(D)
