@@ -239,4 +239,77 @@ Public Class Mon80netTests
         Assert.That(Celda(M2, 3, 4), Iz.EqualTo("TRES"))
     End Sub
 
+    Private Shared Sub Editar(ByVal M As FormBlkMon, ByVal Fila As Integer, ByVal Col As Integer, ByVal Texto As String)
+        M.grdBlk.CurrentCell = M.grdBlk.Rows(Fila).Cells(Col)
+        M.grdBlk.BeginEdit(True)
+        M.grdBlk.EditingControl.Text = Texto
+        M.grdBlk.EndEdit()
+    End Sub
+
+    <Test>
+    Public Sub Interrogacion_RejillaEscrituraEstadoPausaYGrafica()
+        Dim P As New PLC(16)
+        Dim T As New Terminal(17)
+        Try
+            Dim M As FormBlkMon = NuevoMonitor()
+            M.cbCom.Text = "COM16"
+            M.nmDir.Value = 32
+            F.tmrMotor.Start()
+            Assert.That(Esperar(Function() M.lbId.BackColor = Color.Lime))
+            Assert.That(P.Recibio(Trama(1, &HB, 2)))
+            Assert.That(Celda(M, 0, 0), Iz.EqualTo("32"))
+
+            ' Edits wait while the monitor is paused, then go out as one write of the 16 bytes.
+            M.chkPausa.Checked = True
+            Esperar(Function() Not Driver(F).Ocupado)
+            Dim N As Integer = P.Salida.Count
+            Threading.Thread.Sleep(300)
+            Assert.That(P.Salida.Count, Iz.EqualTo(N), "en pausa no se interroga")
+            Editar(M, 0, 2, "3")
+            Editar(M, 2, 2, "255")
+            Editar(M, 3, 2, "128")
+            Assert.That(M.WrNow)
+            M.chkPausa.Checked = False
+            Assert.That(Esperar(Function() P.Recibio(Trama(1, &HA, 2, 3, 0, 255, 128))), "byte")
+            Assert.That(Esperar(Function() Celda(M, 2, 3) = "-32513"))
+            Assert.That({Celda(M, 0, 1), Celda(M, 0, 2), Celda(M, 0, 3), Celda(M, 2, 3)}, Iz.EqualTo({"1", "3", "3", "-32513"}))
+            Esperar(Function() M.lbId.BackColor = Color.Lime)
+            Editar(M, 4, 1, "1")
+            Assert.That(Esperar(Function() P.Recibio(Trama(1, &HA, 2, 3, 0, 255, 128, 1))), "bit")
+            Editar(M, 6, 3, "-2")
+            Assert.That(Esperar(Function() P.Recibio(Trama(1, &HA, 2, 3, 0, 255, 128, 0, 0, 254, 255))), "word")
+            Assert.That(Esperar(Function() M.lbId.BackColor = Color.LightBlue), "TxOk")
+
+            M.chkHexByte.Checked = True
+            M.chkHexWord.Checked = True
+            Assert.That(Esperar(Function() Celda(M, 2, 3) = "80FF"))
+            Assert.That(Celda(M, 2, 2), Iz.EqualTo("FF"))
+            M.chkHexWord.Checked = False
+            M.chkUnsigned.Checked = True
+            M.chkPar.Checked = True
+            Assert.That(Esperar(Function() Celda(M, 2, 3) = "33023"))
+            Assert.That(Celda(M, 3, 2), Iz.Empty)
+
+            M.chkGrf.Checked = True
+            M.nmTimeAdq.Value = 0
+            Assert.That(M.Width, Iz.EqualTo(1024))
+            Dim Curva = M.ZG1.GraphPane.CurveList(0)
+            Assert.That(Esperar(Function() Curva.Points(0).Y = 3 And Curva.Points(1).Y = 3))
+            M.chkGrf.Checked = False
+            Assert.That(M.Width, Iz.EqualTo(364))
+
+            M.nmDir.Value = 576
+            Assert.That(Esperar(Function() Celda(M, 2, 0) = "513"))
+            Assert.That(Celda(M, 1, 0), Iz.Empty)
+            Assert.That(Esperar(Function() P.Recibio(Trama(1, &HB, 36))))
+
+            M.cbCom.Text = "COM17"
+            Assert.That(Esperar(Function() F.lbMsg.Text = "Time out"))
+            Assert.That(M.lbId.BackColor, Iz.EqualTo(Color.Red))
+        Finally
+            P.Detener()
+            T.Cerrar()
+        End Try
+    End Sub
+
 End Class
