@@ -305,7 +305,7 @@ Public Class Mon80netTests
 
             M.cbCom.Text = "COM17"
             Assert.That(Esperar(Function() F.lbMsg.Text = "Time out"))
-            Assert.That(M.lbId.BackColor, Iz.EqualTo(Color.Red))
+            Assert.That(Esperar(Function() M.lbId.BackColor = Color.Red))
         Finally
             P.Detener()
             T.Cerrar()

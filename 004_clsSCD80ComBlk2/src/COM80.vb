@@ -166,7 +166,7 @@ Public Class COM80
         SW.Close()
 
         'Grabando info de los com
-        SW = New IO.StreamWriter(Ruta + "Com.cfg", False, System.Text.Encoding.Default)
+        SW = New IO.StreamWriter(Ruta + "COM.cfg", False, System.Text.Encoding.Default)
         For i = 0 To 7
             S = i.ToString + vbTab
             S += GL.Ports(i).Port.ToString + vbTab
@@ -342,10 +342,10 @@ Public Class COM80
         If Direcc > 8189 Or Direcc < 0 Then Return False
 
         If Dato > 65535 Then
-            Return EscribirPLC(nPLC, 65535, Direcc)
+            Return EscribirPLC(nPLC, 65535.0, Direcc)
         End If
         If Dato < -65535 Then
-            Return EscribirPLC(nPLC, -65535, Direcc)
+            Return EscribirPLC(nPLC, -65535.0, Direcc)
         End If
 
         If Dato < 0 Then
@@ -387,10 +387,10 @@ Public Class COM80
         If Direcc > 8189 Or Direcc < 0 Then Return False
 
         If Dato > 65535 Then
-            Return EscribirPLC(nPLC, 65535, Direcc)
+            Return EscribirPLC(nPLC, 65535.0F, Direcc)
         End If
         If Dato < -65535 Then
-            Return EscribirPLC(nPLC, -65535, Direcc)
+            Return EscribirPLC(nPLC, -65535.0F, Direcc)
         End If
 
         If Dato < 0 Then
@@ -531,11 +531,13 @@ Public Class COM80
     End Function
 
     ''' <summary>
-    ''' Sending starts at the next scan step. Returns False when communication is stopped.
+    ''' Sending starts at the next scan step. Returns False when communication is stopped, True
+    ''' once sending is started.
     ''' </summary>
     Public Function EnviarAhora() As Boolean
         If GL.Sts.ComunicacionActiva = False Then Return False
         GL.Sts.COM.WrPendiente = True
+        Return True
 
     End Function
 
