@@ -50,6 +50,26 @@ case "${1:-}" in
     trap 'kill $plc' EXIT
     monorun mono Mon80net.exe
     ;;
+  fennovik)
+    deps
+    build
+    shift
+    mono 001_FennoVik/ejemplo/bin/Debug/net48/EjemploFV.exe "$@"
+    ;;
+  com80)
+    # COM80's example in a folder of its own (a copy of the sample configuration unless a folder is
+    # given), with the PLC stand-in on the COM port of that configuration.
+    deps
+    build
+    shift
+    if [ -d "${1:-}" ]; then dir=$(cd "$1" && pwd); shift; else dir=$(mktemp -d); cp 004_clsSCD80ComBlk2/ejemplo/cfg/* "$dir"; fi
+    com=$(cut -f2 "$dir/COM.cfg" | head -1)
+    cd "$dir"
+    "$root/stubs/bin/plc80" "$com" &
+    plc=$!
+    trap 'kill $plc' EXIT
+    monorun mono "$root/004_clsSCD80ComBlk2/ejemplo/bin/Debug/net48/Ejemplo80.exe" "$dir" "$@"
+    ;;
   *)
     echo "usage: bash run.sh test | start | fennovik ARGS | com80 ARGS" >&2
     exit 2
