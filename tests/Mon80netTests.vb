@@ -306,6 +306,11 @@ Public Class Mon80netTests
             M.cbCom.Text = "COM17"
             Assert.That(Esperar(Function() F.lbMsg.Text = "Time out"))
             Assert.That(Esperar(Function() M.lbId.BackColor = Color.Red))
+            ' A port that does not open is reported and polling goes on.
+            M.cbCom.Text = "COM99"
+            Assert.That(Esperar(Function() F.lbMsg.Text = "Puerto cerrado"))
+            M.cbCom.Text = "COM16"
+            Assert.That(Esperar(Function() M.lbId.BackColor = Color.Lime))
         Finally
             P.Detener()
             T.Cerrar()

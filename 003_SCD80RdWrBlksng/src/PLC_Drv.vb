@@ -131,7 +131,14 @@ Public Class PLC_Drv
             SetUpCom()
         End If
         If COM.IsOpen = False Then SetUpCom()
-        If COM.IsOpen = False Then COM.Open()
+        ' A port that does not open is a port error too: it clears Ocupado like the others.
+        Try
+            If COM.IsOpen = False Then COM.Open()
+        Catch ex As Exception
+            LC.Sts.Ocupado = False
+            RaiseEvent ComErr(PLC_Drv.E_ComEvt.PuertoCerrado)
+            Exit Sub
+        End Try
 
         'envio
         COM.Write(Bf, 0, Bf.Length)
