@@ -88,9 +88,6 @@ Public Class COM80Tests
     Public Sub EscribirPLC_FormatoDeBytesLimitesYRechazos()
         Assert.That(C.EscribirPLC(0, CByte(1), 0), Iz.False, "detenida")
         C.IniciarComunicacion()
-        C.DetenerComunicacion()
-        Threading.Thread.Sleep(50)
-        clsSCD80ComBlk2.GL.Sts.ComunicacionActiva = True
         Assert.That(C.EscribirPLC(0, CByte(9), 8191), Iz.True)
         Assert.That(C.EscribirPLC(0, CByte(9), 8192), Iz.False)
         Assert.That(C.EscribirPLC(0, CByte(9), -1), Iz.False)
@@ -113,7 +110,7 @@ Public Class COM80Tests
         Assert.That(Wr(1, 0, 16), Iz.EqualTo({44, 1, 0, 0, 44, 1, 255, 0, 255, 255, 0, 0, 255, 255, 255, 0}))
         Assert.That(clsSCD80ComBlk2.GL.MEM(1).Wr(3).Msk, Iz.EqualTo(Modelo_Modo_MskWr.Conservar))
         Assert.That(C.EnviarAhora, Iz.True)
-        clsSCD80ComBlk2.GL.Sts.ComunicacionActiva = False
+        C.DetenerComunicacion()
         Assert.That(C.EnviarAhora, Iz.False)
         Assert.That(C.Limita_a_byte(300), Iz.EqualTo(255))
         Assert.That(C.Limita_a_byte(-5), Iz.EqualTo(0))
