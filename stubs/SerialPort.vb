@@ -1,15 +1,18 @@
 ''' <summary>
 ''' Stand-in for the DataReceived event of System.IO.Ports.SerialPort, which Mono never raises on
 ''' Linux, and for DiscardNull and ReceivedBytesThreshold, whose setters Mono leaves unimplemented.
-''' PLC_Drv names SerialPort unqualified, so it binds to this class of its own namespace. While the
-''' port is open, a timer raises DataReceived whenever ReceivedBytesThreshold bytes or more wait to
-''' be read.
+''' PLC_Drv and COM80 name SerialPort unqualified, so each binds to this class, compiled into its
+''' own namespace. While the port is open, a timer raises DataReceived when new bytes have come in
+''' since the last raise and ReceivedBytesThreshold bytes or more wait to be read. PLC_Drv's handler
+''' reads them all; COM80's reads none and waits for a quiet gap, so bytes left unread are not told
+''' again.
 ''' </summary>
 Public Class SerialPort
     Inherits System.IO.Ports.SerialPort
 
     Public Shadows Event DataReceived As System.IO.Ports.SerialDataReceivedEventHandler
     Private WithEvents tmrPoll As New System.Timers.Timer(1) With {.AutoReset = False}
+    Private Vistos As Integer
 
     ''' <summary>Kept only; Mono never discards null bytes.</summary>
     Public Shadows Property DiscardNull As Boolean
@@ -17,6 +20,7 @@ Public Class SerialPort
 
     Public Shadows Sub Open()
         MyBase.Open()
+        Vistos = 0
         tmrPoll.Start()
     End Sub
 
@@ -28,7 +32,13 @@ Public Class SerialPort
     Private Sub tmrPoll_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tmrPoll.Elapsed
         tmrPoll.Stop()
         Try
-            If IsOpen AndAlso BytesToRead >= ReceivedBytesThreshold Then RaiseEvent DataReceived(Me, Nothing)
+            Dim n As Integer = If(IsOpen, BytesToRead, 0)
+            If n > Vistos AndAlso n >= ReceivedBytesThreshold Then
+                RaiseEvent DataReceived(Me, Nothing)
+                ' Bytes that a handler read leave what waits now new to it.
+                If BytesToRead < n Then n = 0
+            End If
+            Vistos = n
         Catch ex As Exception
             ' The port was closed meanwhile.
         End Try

@@ -138,20 +138,13 @@ Public Class COM80Tests
             C.IniciarComunicacion()
             Assert.That(C.EscribirPLC(0, CByte(77), 40), Iz.True)
             Assert.That(C.EnviarAhora, Iz.True)
-            ' Mono raises no DataReceived, so the test hands each answer of the stand-in to COM80.
-            Dim Recibido = GetType(COM80).GetMethod("COM_DataReceived", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-            ' Block 5 of the second PLC is asked on a line where nothing answers.
-            Dim Vistas As Integer
-            Esperar(Function()
-                        Dim L As String = Nothing
-                        SyncLock P.Salida
-                            If Vistas < P.Salida.Count Then L = P.Salida(Vistas) : Vistas += 1
-                        End SyncLock
-                        If L IsNot Nothing AndAlso L.StartsWith("->")  Then Recibido.Invoke(C, {Nothing, Nothing})
-                        Return False
-                    End Function, 2500)
+            ' The stand-in's replies reach COM80 through the port; block 5 of the second PLC is asked
+            ' on a line where nothing answers.
+            Assert.That(Esperar(Function() C.LeerByteSts(1, 40) AndAlso clsSCD80ComBlk2.GL.Sts.COM.CntIntentosRx(1, 0) > 2))
+            Threading.Thread.Sleep(500)
             Assert.That(Escrituras.First, Iz.EqualTo("0/2"))
             Assert.That(P.Salida(1), Iz.EqualTo("<- " & Trama(1, &HA, 2, 0, 0, 0, 0, 0, 0, 0, 0, 77)))
+            Assert.That(P.Salida.Where(Function(l) l.StartsWith("<- 01 0A")).Count, Iz.EqualTo(1), "escritura confirmada")
             Assert.That(Preguntas, Does.Contain("0/2").And.Contain("0/3").And.Contain("1/5"))
             Assert.That(P.Salida.Where(Function(l) l.StartsWith("<- 01 0B 03")).Count, Iz.EqualTo(1))
             Assert.That(P.Salida.Where(Function(l) l.StartsWith("<- 01 0B 02")).Count, Iz.GreaterThan(2))

@@ -10,7 +10,7 @@ Public Class COM80
 
     Private WithEvents frmCfg As formCfg
 
-    Private WithEvents COM As New IO.Ports.SerialPort
+    Private WithEvents COM As New SerialPort
 
     Public Sub New()
         InicializaVariables()
