@@ -54,8 +54,9 @@ Public Class COM80Tests
     <Test>
     Public Sub Configurar_CambiosDePLCYDePuertosSeConservanYSalvar()
         clsSCD80ComBlk2.GL.COM.PLCBlk(1).Add(Bloque(4, Modelo_Accion_BloquesRd.Leer_1_vez, 2))
+        clsSCD80ComBlk2.GL.Ports(0) = New Str_PuertoSerie With {.Port = 5, .Baudios = 9600, .PortPLC = "A"}
         clsSCD80ComBlk2.GL.Ports(1) = New Str_PuertoSerie With {.Port = 6, .Baudios = 2400, .PortPLC = "B"}
-        Dim Filas As Integer, Modo4 As String = "", Puertos As String = ""
+        Dim Filas As Integer, Modo4 As String = "", Abierto As String = "", Puertos As String = "", Vuelta As String = ""
         Dim T As New Timer With {.Interval = 100}
         AddHandler T.Tick, Sub()
                                Dim Fm As formCfg = Application.OpenForms.OfType(Of formCfg).FirstOrDefault
@@ -66,9 +67,12 @@ Public Class COM80Tests
                                Fm.dgvBLKs.Rows(10).Cells(2).Value = "3"
                                Fm.cbNPLC.SelectedIndex = 1
                                Modo4 = CStr(Fm.dgvBLKs.Rows(4).Cells(1).Value)
+                               Abierto = Fm.cbCOM.Text & Fm.cbBaudios.Text & Fm.cbPortPLC.Text
                                Fm.cbCOM.SelectedIndex = 2
                                Fm.cbComSet.SelectedIndex = 1
                                Puertos = Fm.cbCOM.Text & Fm.cbBaudios.Text & Fm.cbPortPLC.Text
+                               Fm.cbComSet.SelectedIndex = 0
+                               Vuelta = Fm.cbCOM.Text & Fm.cbBaudios.Text & Fm.cbPortPLC.Text
                                Fm.cmdSave.PerformClick()
                                Fm.cmdExit.PerformClick()
                            End Sub
@@ -76,12 +80,12 @@ Public Class COM80Tests
         C.Configurar()
         Assert.That(Filas, Iz.EqualTo(512))
         Assert.That(Modo4, Iz.EqualTo("Leer_1_vez"))
-        Assert.That(Puertos, Iz.EqualTo("62400B"))
+        Assert.That({Abierto, Puertos, Vuelta}, Iz.EqualTo({"59600A", "62400B", "39600A"}))
         Dim B = clsSCD80ComBlk2.GL.COM.PLCBlk(0).Single
         Assert.That({B.nBlk, B.Modo, B.IdPLC}, Iz.EqualTo({10, 1, 3}))
         Assert.That(clsSCD80ComBlk2.GL.Ports(0).Port, Iz.EqualTo(3))
         Assert.That(IO.File.ReadAllText(IO.Path.Combine(Carpeta, "Blk.cfg")), Does.Contain("10" & vbTab & "1" & vbTab & "3"))
-        Assert.That(IO.File.ReadAllLines(IO.Path.Combine(Carpeta, "COM.cfg"))(0), Iz.EqualTo("0" & vbTab & "3" & vbTab & "4800" & vbTab & "A"))
+        Assert.That(IO.File.ReadAllLines(IO.Path.Combine(Carpeta, "COM.cfg"))(0), Iz.EqualTo("0" & vbTab & "3" & vbTab & "9600" & vbTab & "A"))
     End Sub
 
     <Test>

@@ -1095,6 +1095,14 @@ Public Class COM80
         GL.Sts.ReconfigurandoCfg = False
     End Sub
 
+    ''' <summary>
+    ''' The dialog's Load selects its defaults, so port set 1 is shown once it has loaded.
+    ''' </summary>
+    Private Sub frmCfg_Load(ByVal sender As Object, ByVal e As EventArgs) Handles frmCfg.Load
+        ViewComSet(0)
+        frmCfg.HuboCambCom = False
+    End Sub
+
     Private Sub frmCfg_SalvarAhora() Handles frmCfg.SalvarAhora
         SaveCFG()
     End Sub
