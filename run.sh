@@ -4,12 +4,14 @@ set -euo pipefail
 cd "$(dirname "$0")"
 root=$PWD
 export MONO_IOMAP=all DOTNET_CLI_TELEMETRY_OPTOUT=1 DOTNET_NOLOGO=1
+# Mono draws the designers' "Microsoft Sans Serif" with the font this file maps it to.
+export FONTCONFIG_FILE=$root/stubs/fonts.conf
 
 deps() {
   if ! command -v mono >/dev/null || ! command -v xvfb-run >/dev/null || ! command -v gcc >/dev/null \
-     || ! ls /usr/lib/libgdiplus.so* >/dev/null 2>&1; then
+     || ! ls /usr/lib/libgdiplus.so* >/dev/null 2>&1 || ! [ -d /usr/share/fonts/truetype/liberation ]; then
     apt-get update
-    DEBIAN_FRONTEND=noninteractive apt-get install -y mono-complete xvfb xauth libgdiplus gcc libc6-dev
+    DEBIAN_FRONTEND=noninteractive apt-get install -y mono-complete xvfb xauth libgdiplus gcc libc6-dev fonts-liberation
   fi
 }
 
