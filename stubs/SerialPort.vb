@@ -35,7 +35,7 @@ Public Class SerialPort
             Dim n As Integer = If(IsOpen, BytesToRead, 0)
             If n > Vistos AndAlso n >= ReceivedBytesThreshold Then
                 RaiseEvent DataReceived(Me, Nothing)
-                ' Bytes that a handler read leave what waits now new to it.
+                ' If the handler read, whatever waits now came in after it did.
                 If BytesToRead < n Then n = 0
             End If
             Vistos = n
