@@ -37,7 +37,8 @@ case "${1:-}" in
     runner=$(ls "$(dotnet nuget locals global-packages -l | sed 's/^[^:]*: //')"nunit.consolerunner/3.16.3/tools/nunit3-console.exe)
     cd tests/bin/Debug/net48
     set +e
-    monorun mono "$runner" Pruebas.dll --noresult --labels=Before | tee /tmp/pruebas.log
+    # In process: under Mono the runner's separate agent can drop its connection while it stops.
+    monorun mono "$runner" Pruebas.dll --inprocess --noresult --labels=Before | tee /tmp/pruebas.log
     rc=${PIPESTATUS[0]}
     set -e
     sed -n 's/^ *Test Count: [0-9]*, Passed: \([0-9]*\), Failed: \([0-9]*\).*/\1 passed, \2 failed/p' /tmp/pruebas.log
