@@ -32,12 +32,11 @@ Public Class PLC_DrvTests
     End Sub
 
     <Test>
-    Public Sub ReadBlk_ArmaLaTramaYRechazaBloqueFueraDeRangoOOcupado()
+    Public Sub ReadBlk_ArmaLaTramaYRechazaBloqueFueraDeRango()
         Dim P As New PLC(11)
         Try
             Drv.PuertoCom = 11
             Assert.That(Drv.ReadBlk(1, 5), Iz.True)
-            Assert.That(Drv.ReadBlk(1, 6), Iz.False, "ocupado")
             Assert.That(Esperar(Function() NuevoRx = 1))
             Assert.That(P.Recibio(Trama(1, &HB, 5)))
             Assert.That(Drv.ReadBlk(1, 300), Iz.True)
@@ -73,7 +72,7 @@ Public Class PLC_DrvTests
     End Sub
 
     <Test>
-    Public Sub Respuestas_LongitudChecksumSilencioYEscrituraRechazada()
+    Public Sub Respuestas_LongitudChecksumSilencioOcupadoYEscrituraRechazada()
         Dim T As New Terminal(13)
         Try
             Drv.PuertoCom = 13
@@ -95,6 +94,7 @@ Public Class PLC_DrvTests
 
             Drv.ReadBlk(1, 0)
             T.Leer()
+            Assert.That(Drv.ReadBlk(1, 6), Iz.False, "ocupado")
             Assert.That(Esperar(Function() Errores.Count = 3))
             Assert.That(Errores(2), Iz.EqualTo(PLC_Drv.E_ComEvt.TimeOut))
 
