@@ -5,6 +5,8 @@
  * and the XOR of bytes 0 to 18. It keeps an 8192-byte memory per PLC id, starting at zero:
  * read 0x0B / 0x1B (block + 256) answers with the 16 bytes of the block; write 0x0A / 0x1A stores
  * the 16 bytes and answers with byte 3 = 0xAA. Each frame it gets and sends is printed.
+ * Before each reply it waits the time that the reply's 20 bytes (11 bits each) take on a real line
+ * at the speed that the program set on the port, so a reply never comes sooner than a PLC's could.
  */
 #define _XOPEN_SOURCE 600
 #define _DEFAULT_SOURCE
@@ -34,6 +36,21 @@ static void print_frame(const char *dir, const unsigned char *f)
     for (int i = 0; i < 20; i++)
         printf(" %02X", f[i]);
     printf("\n");
+}
+
+/* Waits the time that 20 bytes of 11 bits take at the port's current output speed. */
+static void line_time(int m)
+{
+    static const struct { speed_t b; long bps; } v[] = {
+        {B1200, 1200}, {B2400, 2400}, {B4800, 4800}, {B9600, 9600}, {B19200, 19200},
+        {B38400, 38400}, {B57600, 57600}, {B115200, 115200}};
+    struct termios t;
+    long bps = 9600;
+    if (tcgetattr(m, &t) == 0)
+        for (size_t i = 0; i < sizeof v / sizeof v[0]; i++)
+            if (cfgetospeed(&t) == v[i].b)
+                bps = v[i].bps;
+    usleep(20 * 11 * 1000000L / bps);
 }
 
 static unsigned char xor19(const unsigned char *f)
@@ -112,6 +129,7 @@ int main(int argc, char **argv)
             continue;
         }
         f[19] = xor19(f);
+        line_time(m);
         if (write(m, f, 20) == 20)
             print_frame("->", f);
     }
