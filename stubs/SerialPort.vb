@@ -5,14 +5,16 @@
 ''' own namespace. While the port is open, a timer raises DataReceived when new bytes have come in
 ''' since the last raise and ReceivedBytesThreshold bytes or more wait to be read. PLC_Drv's handler
 ''' reads them all; COM80's reads none and waits for a quiet gap, so bytes left unread are not told
-''' again.
+''' again. The timer is periodic because Mono loses a one-shot timer that is re-armed from its
+''' own handler.
 ''' </summary>
 Public Class SerialPort
     Inherits System.IO.Ports.SerialPort
 
     Public Shadows Event DataReceived As System.IO.Ports.SerialDataReceivedEventHandler
-    Private WithEvents tmrPoll As New System.Timers.Timer(1) With {.AutoReset = False}
+    Private WithEvents tmrPoll As New System.Timers.Timer(1)
     Private Vistos As Integer
+    Private EnCurso As Integer
 
     ''' <summary>Kept only; Mono never discards null bytes.</summary>
     Public Shadows Property DiscardNull As Boolean
@@ -30,7 +32,7 @@ Public Class SerialPort
     End Sub
 
     Private Sub tmrPoll_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tmrPoll.Elapsed
-        tmrPoll.Stop()
+        If Threading.Interlocked.Exchange(EnCurso, 1) = 1 Then Exit Sub
         Try
             Dim n As Integer = If(IsOpen, BytesToRead, 0)
             If n > Vistos AndAlso n >= ReceivedBytesThreshold Then
@@ -42,6 +44,6 @@ Public Class SerialPort
         Catch ex As Exception
             ' The port was closed meanwhile.
         End Try
-        If IsOpen Then tmrPoll.Start()
+        EnCurso = 0
     End Sub
 End Class
