@@ -31,6 +31,7 @@ Public Class FennoVikTests
         Assert.That(FV.Rutas.CutExt("/a/b/datos.prg"), Iz.EqualTo("datos"))
         Assert.That(FV.Rutas.CutPath("/a/b/datos.prg"), Iz.EqualTo("datos.prg"))
         Assert.That(FV.Rutas.GetExt("/a/b/datos.prg"), Iz.EqualTo(".prg"))
+        Assert.That(FV.Rutas.GetPath("/a/b/datos.prg"), Iz.EqualTo("/a/b"))
     End Sub
 
     <Test>

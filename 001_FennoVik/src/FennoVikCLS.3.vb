@@ -22,7 +22,7 @@ Partial Public Class FennoVikCLS
             If SN = "" Then Return False
             SN = SN.Replace(",", LcSepDec)
             SN = SN.Replace(".", LcSepDec)
-            If Val(SN) = 0 Then Return False
+            If Val(SN.Replace(LcSepDec, ".")) = 0 Then Return False
             Return True
         End Function
 

@@ -58,7 +58,7 @@ Partial Public Class FennoVikCLS
             Return System.IO.Path.GetFileName(FullPath)
         End Function
         Public Function GetPath(ByVal FullPathFile As String) As String
-            Return System.IO.Path.GetFullPath(FullPathFile)
+            Return System.IO.Path.GetDirectoryName(System.IO.Path.GetFullPath(FullPathFile))
         End Function
 
         Public Function GetPathArray(ByVal FullPath As String) As String()
