@@ -126,6 +126,8 @@ Module Ayudas
         Public Sub Cerrar()
             close(Esclavo)
             close(Fd)
+            Esclavo = -1
+            Fd = -1
             IO.File.Delete(Enlace)
         End Sub
     End Class

@@ -72,7 +72,7 @@ Public Class PLC_DrvTests
     End Sub
 
     <Test>
-    Public Sub Respuestas_LongitudChecksumSilencioOcupadoYEscrituraRechazada()
+    Public Sub Respuestas_LongitudChecksumSilencioOcupadoEscrituraRechazadaYLineaCortada()
         Dim T As New Terminal(13)
         Try
             Drv.PuertoCom = 13
@@ -105,6 +105,12 @@ Public Class PLC_DrvTests
             Assert.That(Esperar(Function() Errores.Count = 4))
             Assert.That(Errores(3), Iz.EqualTo(PLC_Drv.E_ComEvt.TxErr))
             Assert.That(TxOk + NuevoRx, Iz.EqualTo(0))
+            Assert.That(Drv.Ocupado, Iz.False)
+
+            ' The line hangs up while the port stays open: the write fails and frees the driver.
+            T.Cerrar()
+            Drv.ReadBlk(1, 0)
+            Assert.That(Errores(4), Iz.EqualTo(PLC_Drv.E_ComEvt.PuertoCerrado))
             Assert.That(Drv.Ocupado, Iz.False)
         Finally
             T.Cerrar()

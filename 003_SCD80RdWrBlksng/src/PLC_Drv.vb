@@ -131,17 +131,17 @@ Public Class PLC_Drv
             SetUpCom()
         End If
         If COM.IsOpen = False Then SetUpCom()
-        ' A port that does not open is a port error too: it clears Ocupado like the others.
+        ' A port that does not open or write is a port error too: it clears Ocupado like the others.
         Try
             If COM.IsOpen = False Then COM.Open()
+
+            'envio
+            COM.Write(Bf, 0, Bf.Length)
         Catch ex As Exception
             LC.Sts.Ocupado = False
             RaiseEvent ComErr(PLC_Drv.E_ComEvt.PuertoCerrado)
             Exit Sub
         End Try
-
-        'envio
-        COM.Write(Bf, 0, Bf.Length)
         ' Timeout in ms allows 12 bits per byte with a threefold margin, e.g. 20 bytes at 9600
         ' baud gives 20*12*1000*3/9600 = 75 ms. Baudios must be set nonzero before the first send.
         ToutTx = Bf.Length * 12 * 1000 * 3 * 1 / LC.COM.Baudios
