@@ -107,7 +107,7 @@ Public Class Mon80netTests
     <Test>
     Public Sub ExtraeEquPrg_LeeEQUsIgnorandoComentariosYOtrasLineas()
         Dim Prg As String = IO.Path.GetTempFileName
-        IO.File.WriteAllLines(Prg, {"MOTOR EQU 37", vbTab & "BOMBA" & vbTab & "equ   100 ; llenado", "; NIVEL EQU 5",
+        IO.File.WriteAllLines(Prg, {"MOTOR EQU 37", "HEXA EQU 1FH", "LEJOS EQU 9000", vbTab & "BOMBA" & vbTab & "equ   100 ; llenado", "; NIVEL EQU 5",
                                     "NIVEL   EQU    5", "LD MOTOR", "", "SOLO EQU"})
         Dim E As New ClassEQU
         E(9) = "VIEJO"
@@ -134,7 +134,7 @@ Public Class Mon80netTests
     End Sub
 
     <Test>
-    Public Sub Direccion_RedondeaAlBloqueIgnoraVacioYNoNumericoYSubeBaja()
+    Public Sub Direccion_RedondeaAlBloqueIgnoraVacioNoNumericoYFueraDeRangoYSubeBaja()
         Dim M As FormBlkMon = NuevoMonitor()
         M.ListaEQUs = Enumerable.Range(0, 8192).Select(Function(n) "E" & n).ToArray
         ResponderInputBox("37")
@@ -142,7 +142,7 @@ Public Class Mon80netTests
         Assert.That(M.nmDir.Value, Iz.EqualTo(32))
         Assert.That(M.Text, Iz.EqualTo("Bloque 2"))
         Assert.That(Celda(M, 5, 4), Iz.EqualTo("E37"))
-        For Each T As String In {"", "abc"}
+        For Each T As String In {"", "abc", "9000"}
             ResponderInputBox(T)
             M.cmdNewDir.PerformClick()
             Assert.That(M.nmDir.Value, Iz.EqualTo(32))
@@ -284,6 +284,15 @@ Public Class Mon80netTests
             M.chkHexWord.Checked = True
             Assert.That(Esperar(Function() Celda(M, 2, 3) = "80FF"))
             Assert.That(Celda(M, 2, 2), Iz.EqualTo("FF"))
+            ' Hex edits: a byte, a word on an odd row (bytes 9 and 10) and a bit.
+            Editar(M, 8, 2, "1F")
+            Assert.That(Esperar(Function() P.Recibio(Trama(1, &HA, 2, 3, 0, 255, 128, 0, 0, 254, 255, 31))), "byte hex")
+            Assert.That(Esperar(Function() Celda(M, 8, 3) = "001F"))
+            Editar(M, 9, 3, "ABCD")
+            Assert.That(Esperar(Function() P.Recibio(Trama(1, &HA, 2, 3, 0, 255, 128, 0, 0, 254, 255, 31, &HCD, &HAB))), "palabra hex")
+            Assert.That(Esperar(Function() Celda(M, 10, 2) = "AB"))
+            Editar(M, 12, 1, "1")
+            Assert.That(Esperar(Function() P.Recibio(Trama(1, &HA, 2, 3, 0, 255, 128, 0, 0, 254, 255, 31, &HCD, &HAB, 0, 1))), "bit hex")
             M.chkHexWord.Checked = False
             M.chkUnsigned.Checked = True
             M.chkPar.Checked = True
@@ -295,6 +304,10 @@ Public Class Mon80netTests
             Assert.That(M.Width, Iz.EqualTo(1024))
             Dim Curva = M.ZG1.GraphPane.CurveList(0)
             Assert.That(Esperar(Function() Curva.Points(0).Y = 3 And Curva.Points(1).Y = 3))
+            M.chkHexWord.Checked = True
+            M.nmLnk.Value = 2
+            Assert.That(Esperar(Function() Enumerable.Range(0, Curva.Points.Count).Any(Function(i) Curva.Points(i).Y = 33023)))
+            M.chkHexWord.Checked = False
             M.chkGrf.Checked = False
             Assert.That(M.Width, Iz.EqualTo(364))
 
@@ -302,6 +315,10 @@ Public Class Mon80netTests
             Assert.That(Esperar(Function() Celda(M, 2, 0) = "513"))
             Assert.That(Celda(M, 1, 0), Iz.Empty)
             Assert.That(Esperar(Function() P.Recibio(Trama(1, &HB, 36))))
+            ' The blank odd rows write the bytes read from this block.
+            Assert.That(Esperar(Function() Celda(M, 2, 2) = "00"))
+            Editar(M, 0, 2, "7")
+            Assert.That(Esperar(Function() P.Recibio(Trama(1, &HA, 36, 7))), "filas en blanco")
 
             M.cbCom.Text = "COM17"
             Assert.That(Esperar(Function() F.lbMsg.Text = "Time out"))

@@ -128,8 +128,10 @@ Public Class ClassEQU
             If Ar.Length < 3 Then Continue Do         ' solo EQU, ignora cualquier parametro.
             If Ar(0).StartsWith(";") Then Continue Do 'ignora comentarios.
             If Ar(1).ToLower <> "equ" Then Continue Do
-            ' The third word, converted with CInt, is the address.
-            _EQUs(CInt(Ar(2))) = Ar(0)              ' la primer palabra.
+            ' The third word, converted with CInt, is the address; a line whose address is not a
+            ' number, or lies outside the table, is skipped.
+            If Not IsNumeric(Ar(2)) Then Continue Do
+            EQU(CInt(Ar(2))) = Ar(0)              ' la primer palabra.
         Loop
         R.Close()
     End Sub

@@ -237,12 +237,13 @@ Public Class FormBlkMon
             End If
             If chkGrf.Checked And fAdq Then
                 fAdq = False
-                ' Row 15 has no word, so the graph plots its byte instead. CLst is a ring of
-                ' nmMaxX points and gX wraps to 0 at the end.
+                ' Row 15 has no word, so the graph plots its byte instead; a blank row plots 0.
+                ' CLst is a ring of nmMaxX points and gX wraps to 0 at the end.
                 If nmLnk.Value = 15 Then
-                    CLst(gX).Y = CDbl(.Rows(CInt(nmLnk.Value)).Cells(2).Value)
+                    CLst(gX).Y = Val(If(chkHexByte.Checked, "&H", "") & .Rows(CInt(nmLnk.Value)).Cells(2).Value)
                 Else
-                    CLst(gX).Y = CDbl(.Rows(CInt(nmLnk.Value)).Cells(3).Value)
+                    CLst(gX).Y = Val(If(chkHexWord.Checked, "&H", "") & .Rows(CInt(nmLnk.Value)).Cells(3).Value)
+                    If chkUnsigned.Checked Then CLst(gX).Y = CLng(CLst(gX).Y) And 65535
                 End If
                 gX += 1
                 If gX >= nmMaxX.Value Then gX = 0
@@ -324,18 +325,23 @@ Public Class FormBlkMon
             Case 1
                 For N = 0 To 15
                     ' Bit 0 comes from the Bit column and bits 1 to 7 from the Byte column, e.g.
-                    ' bit 1 and byte 6 give 7.
-                    _Tx(N) = CByte((grdBlk.Rows(N).Cells(1).Value And 1) Or (grdBlk.Rows(N).Cells(2).Value And 254))
+                    ' bit 1 and byte 6 give 7. A blank row takes the byte last read.
+                    Try
+                        _Tx(N) = CByte((grdBlk.Rows(N).Cells(1).Value And 1) Or ((If(chkHexByte.Checked, "&H", "") & grdBlk.Rows(N).Cells(2).Value) And 254))
+                    Catch ex As Exception
+                        _Tx(N) = Buff(N)
+                    End Try
                 Next
                 WrNow = True
 
             Case 2
                 For N = 0 To 15
-                    ' A row whose cell cannot be converted keeps its previous _Tx byte.
+                    ' A row whose cell cannot be converted, such as a blank one, takes the byte last
+                    ' read.
                     Try
-                        _Tx(N) = CByte((grdBlk.Rows(N).Cells(2).Value And 255))
+                        _Tx(N) = CByte(((If(chkHexByte.Checked, "&H", "") & grdBlk.Rows(N).Cells(2).Value) And 255))
                     Catch ex As Exception
-
+                        _Tx(N) = Buff(N)
                     End Try
                 Next
                 WrNow = True
@@ -345,10 +351,14 @@ Public Class FormBlkMon
                 AUX = New Byte(1) {}
                 ' Each word is split low byte first into _Tx(N) and high byte into _Tx(N+1).
                 For N = 0 To 14 Step 2 'No voy a validar si son pares, eso lo hace el control
-                    AUX = System.BitConverter.GetBytes((grdBlk.Rows(N).Cells(3).Value And 65535L))
+                    AUX = System.BitConverter.GetBytes(((If(chkHexWord.Checked, "&H", "") & grdBlk.Rows(N).Cells(3).Value) And 65535L))
                     _Tx(N) = AUX(0)
                     _Tx(N + 1) = AUX(1)
                 Next
+                ' An odd row's word overlaps the even rows around it, so the edited row goes last.
+                AUX = System.BitConverter.GetBytes(((If(chkHexWord.Checked, "&H", "") & grdBlk.Rows(e.RowIndex).Cells(3).Value) And 65535L))
+                _Tx(e.RowIndex) = AUX(0)
+                _Tx(e.RowIndex + 1) = AUX(1)
                 WrNow = True
             Case 4
         End Select
@@ -394,9 +404,10 @@ Public Class FormBlkMon
         newD = InputBox("Dirección a monitorear", "Dirección", nmDir.Value.ToString)
         If newD = "" Then Exit Sub
         If Not IsNumeric(newD) Then Exit Sub
-        ' Rounds down to the start of a 16-address block, e.g. 37 gives 32. Empty or non-numeric
-        ' input is ignored.
+        ' Rounds down to the start of a 16-address block, e.g. 37 gives 32. Empty, non-numeric or
+        ' out-of-range input is ignored.
         Dim D As Integer = (CInt(newD) \ 16) * 16
+        If D < nmDir.Minimum Or D > nmDir.Maximum Then Exit Sub
         nmDir.Value = D
         Equ2Grid(D)
         NewDirMNG(D)
