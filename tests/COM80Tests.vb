@@ -56,6 +56,17 @@ Public Class COM80Tests
         clsSCD80ComBlk2.GL.COM.PLCBlk(1).Add(Bloque(4, Modelo_Accion_BloquesRd.Leer_1_vez, 2))
         clsSCD80ComBlk2.GL.Ports(0) = New Str_PuertoSerie With {.Port = 5, .Baudios = 9600, .PortPLC = "A"}
         clsSCD80ComBlk2.GL.Ports(1) = New Str_PuertoSerie With {.Port = 6, .Baudios = 2400, .PortPLC = "B"}
+        ' The first controller is scanned meanwhile, on a port that is not there.
+        For Each n As Integer In {1, 2, 3}
+            clsSCD80ComBlk2.GL.COM.PLCBlk(0).Add(Bloque(n, Modelo_Accion_BloquesRd.LeerSiempre, 1))
+        Next
+        Dim Preguntas As New List(Of String)
+        AddHandler C.Interrogando, Sub(n, Id, Blk)
+                                       SyncLock Preguntas
+                                           Preguntas.Add(n & "/" & Blk)
+                                       End SyncLock
+                                   End Sub
+        C.IniciarComunicacion()
         Dim Filas As Integer, Modo4 As String = "", Abierto As String = "", Puertos As String = "", Vuelta As String = ""
         Dim T As New Timer With {.Interval = 100}
         AddHandler T.Tick, Sub()
@@ -63,7 +74,12 @@ Public Class COM80Tests
                                If Fm Is Nothing OrElse Not Fm.Visible Then Exit Sub
                                T.Stop()
                                Filas = Fm.dgvBLKs.Rows.Count
+                               For Each n As Integer In {1, 2, 3}
+                                   Fm.dgvBLKs.Rows(n).Cells(1).Value = "NoLeer"
+                               Next
                                Fm.dgvBLKs.Rows(10).Cells(1).Value = "LeerSiempre"
+                               ' The list is rebuilt while the scan waits on its third entry.
+                               Esperar(Function() clsSCD80ComBlk2.GL.Sts.COM.nPLC = 0 And clsSCD80ComBlk2.GL.Sts.COM.Item = 2)
                                Fm.dgvBLKs.Rows(10).Cells(2).Value = "3"
                                Fm.cbNPLC.SelectedIndex = 1
                                Modo4 = CStr(Fm.dgvBLKs.Rows(4).Cells(1).Value)
@@ -83,6 +99,7 @@ Public Class COM80Tests
         Assert.That({Abierto, Puertos, Vuelta}, Iz.EqualTo({"59600A", "62400B", "39600A"}))
         Dim B = clsSCD80ComBlk2.GL.COM.PLCBlk(0).Single
         Assert.That({B.nBlk, B.Modo, B.IdPLC}, Iz.EqualTo({10, 1, 3}))
+        Assert.That(Esperar(Function() Preguntas.Contains("0/10")), "el barrido sigue")
         Assert.That(clsSCD80ComBlk2.GL.Ports(0).Port, Iz.EqualTo(3))
         Assert.That(IO.File.ReadAllText(IO.Path.Combine(Carpeta, "Blk.cfg")), Does.Contain("10" & vbTab & "1" & vbTab & "3"))
         Assert.That(IO.File.ReadAllLines(IO.Path.Combine(Carpeta, "COM.cfg"))(0), Iz.EqualTo("0" & vbTab & "3" & vbTab & "9600" & vbTab & "A"))
@@ -136,6 +153,8 @@ Public Class COM80Tests
         Try
             clsSCD80ComBlk2.GL.Ports(0) = New Str_PuertoSerie With {.Port = 18, .Baudios = 4800, .PortPLC = "A"}
             clsSCD80ComBlk2.GL.Ports(1) = New Str_PuertoSerie With {.Port = 19, .Baudios = 4800, .PortPLC = "B"}
+            ' The scan starts on block 4, on the silent line; the write of block 2 goes to the PLC.
+            clsSCD80ComBlk2.GL.COM.PLCBlk(0).Add(Bloque(4, Modelo_Accion_BloquesRd.LeerSiempre, 2))
             clsSCD80ComBlk2.GL.COM.PLCBlk(0).Add(Bloque(2, Modelo_Accion_BloquesRd.LeerSiempre, 1))
             clsSCD80ComBlk2.GL.COM.PLCBlk(0).Add(Bloque(3, Modelo_Accion_BloquesRd.Leer_1_vez, 1))
             clsSCD80ComBlk2.GL.COM.PLCBlk(1).Add(Bloque(5, Modelo_Accion_BloquesRd.LeerSiempre, 2, 2))

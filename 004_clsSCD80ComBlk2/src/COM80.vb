@@ -83,7 +83,7 @@ Public Class COM80
                     nPLC = CInt(Val(S))
                 Else
                     L = Split(S, vbTab)
-                    If L.Length >= 5 Then
+                    If L.Length >= 6 Then
                         B = New Str_BlkRd
                         Modo = CType(3, Modelo_Accion_BloquesRd)
                         B.nBlk = CInt(Val(L(0)))
@@ -825,7 +825,8 @@ Public Class COM80
         Dim nComSet As Integer
 
         'configuramos
-        nComSet = GL.COM.PLCBlk(nPLC)(GL.Sts.COM.Item).ComSet - 1
+        ' A write goes out on the port set of its own block entry, a read on that of the scan's.
+        nComSet = GL.COM.PLCBlk(nPLC)(If(GL.Sts.COM.Sts = Modelo_Sts_TxRx.TxEscritura, GL.Sts.COM.WItem, GL.Sts.COM.Item)).ComSet - 1
         Dim nComReal As Integer
 
         nComReal = GL.Ports(nComSet).Port
@@ -886,7 +887,7 @@ Public Class COM80
 
         Error_AlgunByte = False
         If COM.BytesToRead <> 0 Then
-            ReDim B(COM.BytesToRead)
+            ReDim B(COM.BytesToRead - 1)
             COM.Read(B, 0, COM.BytesToRead)
 
             cs = 0
@@ -926,9 +927,9 @@ Public Class COM80
     End Sub
 
     ''' <summary>
-    ''' Handles a read reply, or a timeout when Rx is Nothing. Attempts are counted per controller
-    ''' and block entry. The block's 16 bytes are marked Malo only once the count exceeds Re_Lect;
-    ''' until then they keep their previous status.
+    ''' Handles a read reply, or a timeout when Rx is Nothing. Failed attempts since the last good
+    ''' reply are counted per controller and block entry. The block's 16 bytes are marked Malo only
+    ''' once the count exceeds Re_Lect; until then they keep their previous status.
     ''' </summary>
     Private Sub AsumeRx(ByVal Rx() As Byte, ByVal Er As Boolean)
         Dim i As Integer
@@ -960,6 +961,7 @@ Public Class COM80
                 GL.MEM(nPLC).Rd(Addr + i).Sts = Modelo_BuenoMalo.Bueno
                 GL.MEM(nPLC).Rd(Addr + i).Valor = Rx(i + 3)
             Next
+            GL.Sts.COM.CntIntentosRx(nPLC, nIt) = 0
 
             b2 = GL.COM.PLCBlk(nPLC)(nIt)
             ' Every block with a non-zero mode gets the Leido bit, but only Leer_1_vez blocks
@@ -995,7 +997,7 @@ Public Class COM80
             GL.Sts.COM.CntIntentosTx(nPLC, nIt) += 1
 
             'Me fijo si supero los intentos, si superÃ³ pongo mala la conexiÃ³n de los bytes
-            If GL.Sts.COM.CntIntentosTx(nPLC, nIt) > GL.COM.PLCBlk(nPLC)(nIt).Re_Lect Then
+            If GL.Sts.COM.CntIntentosTx(nPLC, nIt) > GL.COM.PLCBlk(nPLC)(nIt).Re_Escr Then
 
                 Addr = GL.COM.PLCBlk(nPLC)(nIt).nBlk * 16
                 For i = 0 To 15
@@ -1090,6 +1092,13 @@ Public Class COM80
 
         End With
 
+        ' The scan starts this controller's new list from its first entry, and lets go a reply
+        ' still awaited, which refers to the old list.
+        If GL.Sts.COM.nPLC = frmCfg.nPLC_Corresp Then
+            GL.Sts.COM.Item = 0
+            GL.Sts.COM.Sts = Modelo_Sts_TxRx.Nada
+        End If
+
         ViewCfg(nPLC)
         frmCfg.HuboCambios = False
         GL.Sts.ReconfigurandoCfg = False
@@ -1166,7 +1175,7 @@ Public Class COM80
 
     ''' <summary>
     ''' Each arriving chunk restarts TmrByte, so the reply is analysed only after a quiet gap. At
-    ''' 4800 baud the gap is 24000 / 4800 = 5 ms.
+    ''' 4800 baud the gap is 24000 / 4800 = 5 ms, and at any speed at least 1 ms.
     ''' </summary>
     Private Sub COM_DataReceived(ByVal sender As System.Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) Handles COM.DataReceived
         TmrTOut.Stop()
@@ -1175,7 +1184,7 @@ Public Class COM80
 
         Dim Tout As Integer
 
-        Tout = 24000 / COM.BaudRate
+        Tout = Math.Max(1, 24000 / COM.BaudRate)
 
         TmrByte.Interval = Tout
         TmrByte.Start()
