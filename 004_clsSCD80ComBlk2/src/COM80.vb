@@ -888,7 +888,7 @@ Public Class COM80
         Error_AlgunByte = False
         If COM.BytesToRead <> 0 Then
             ReDim B(COM.BytesToRead - 1)
-            COM.Read(B, 0, COM.BytesToRead)
+            COM.Read(B, 0, B.Length)
 
             cs = 0
             ' A valid frame has at least 20 bytes, and its first 20 bytes XOR to zero.
