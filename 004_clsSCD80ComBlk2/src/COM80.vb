@@ -1067,6 +1067,12 @@ Public Class COM80
 
         ' The scan idles while this flag is set, so it never walks a half-rebuilt block list.
         GL.Sts.ReconfigurandoCfg = True
+        ' The scan starts this controller's new list from its first entry, and lets go a reply
+        ' still awaited, which refers to the old list.
+        If GL.Sts.COM.nPLC = frmCfg.nPLC_Corresp Then
+            GL.Sts.COM.Item = 0
+            GL.Sts.COM.Sts = Modelo_Sts_TxRx.Nada
+        End If
         GL.COM.PLCBlk(frmCfg.nPLC_Corresp).Clear()
 
         With frmCfg.dgvBLKs
@@ -1091,13 +1097,6 @@ Public Class COM80
             Next
 
         End With
-
-        ' The scan starts this controller's new list from its first entry, and lets go a reply
-        ' still awaited, which refers to the old list.
-        If GL.Sts.COM.nPLC = frmCfg.nPLC_Corresp Then
-            GL.Sts.COM.Item = 0
-            GL.Sts.COM.Sts = Modelo_Sts_TxRx.Nada
-        End If
 
         ViewCfg(nPLC)
         frmCfg.HuboCambios = False
