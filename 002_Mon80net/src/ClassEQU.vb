@@ -84,7 +84,7 @@ Public Class ClassEQU
                 ' Line n of the file names address n.
                 EQUs(i) = R.ReadLine()
                 i += 1
-                If i = 8191 Then Exit Do
+                If i = 8192 Then Exit Do
             Loop
             R.Close()
             _EquNombre = IO.Path.GetFileName(.FileName)
@@ -116,24 +116,24 @@ Public Class ClassEQU
         ' Cleared first so names from an earlier table do not survive.
         Call ClearEQU
         Dim CP As New clsCompacta
-        Dim R As New IO.StreamReader(Archivo, System.Text.Encoding.Default)
-        Do While Not R.EndOfStream
-            Dim L As String = R.ReadLine
-            L = L.Trim
-            ' Split breaks on spaces only, so tabs are turned into spaces.
-            L = L.Replace(vbTab, " ")
-            Dim Ar() As String = Split(L)        'Debe contener EQU y direccion
-            ' Repeated spaces leave empty items; compacting moves the words to the front.
-            Ar = CType(CP.CompactaArray(Ar), String())
-            If Ar.Length < 3 Then Continue Do         ' solo EQU, ignora cualquier parametro.
-            If Ar(0).StartsWith(";") Then Continue Do 'ignora comentarios.
-            If Ar(1).ToLower <> "equ" Then Continue Do
-            ' The third word, converted with CInt, is the address; a line whose address is not a
-            ' number, or lies outside the table, is skipped.
-            If Not IsNumeric(Ar(2)) Then Continue Do
-            EQU(CInt(Ar(2))) = Ar(0)              ' la primer palabra.
-        Loop
-        R.Close()
+        Using R As New IO.StreamReader(Archivo, System.Text.Encoding.Default)
+            Do While Not R.EndOfStream
+                Dim L As String = R.ReadLine
+                L = L.Trim
+                ' Split breaks on spaces only, so tabs are turned into spaces.
+                L = L.Replace(vbTab, " ")
+                Dim Ar() As String = Split(L)        'Debe contener EQU y direccion
+                ' Repeated spaces leave empty items; compacting moves the words to the front.
+                Ar = CType(CP.CompactaArray(Ar), String())
+                If Ar.Length < 3 Then Continue Do         ' solo EQU, ignora cualquier parametro.
+                If Ar(0).StartsWith(";") Then Continue Do 'ignora comentarios.
+                If Ar(1).ToLower <> "equ" Then Continue Do
+                ' The third word, converted with CInt, is the address; a line whose address is not a
+                ' number, or lies outside the table, is skipped.
+                If Not IsNumeric(Ar(2)) Then Continue Do
+                EQU(CInt(Ar(2))) = Ar(0)              ' la primer palabra.
+            Loop
+        End Using
     End Sub
     Private Sub ClearEQU()
         For i As Integer = 0 To 8191

@@ -41,6 +41,7 @@ Public Class FormBlkMon
 
             End Try
         Next
+        tmrAdq.Dispose()
         RaiseEvent RemoveMe(wId)
     End Sub
 
@@ -78,7 +79,7 @@ Public Class FormBlkMon
     End Sub
 
     Private Sub nmDir_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles nmDir.ValueChanged
-        If nmDir.Value - (16 * (nmDir.Value \ 16)) < 0 Then
+        If nmDir.Value - (16 * (nmDir.Value \ 16)) <> 0 Then
             nmDir.BackColor = Color.Red
         Else
             nmDir.BackColor = SystemColors.Window
@@ -386,8 +387,8 @@ Public Class FormBlkMon
         If Direc >= 0 Then
             D = Direc
         Else
-            ' With no argument the base address is read back from the first grid row.
-            D = grdBlk.Rows(0).Cells(0).Value
+            ' With no argument the base address is the monitored address.
+            D = nmDir.Value
         End If
         For I As Integer = 0 To 15
             grdBlk.Rows(I).Cells(4).Value = EQUs(D + I)
@@ -537,7 +538,7 @@ Public Class FormBlkMon
     Private Sub cmdFav_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdFav.Click
         If cbFav.Items.Count > 0 Then
             ' The address is not added again if it is already listed.
-            If cbFav.Items.IndexOf(nmDir.Value) >= 0 Then Exit Sub
+            If cbFav.FindStringExact(nmDir.Value.ToString) >= 0 Then Exit Sub
             cbFav.Items.Add(nmDir.Value)
         Else
             cbFav.Items.Add(nmDir.Value)

@@ -11,7 +11,7 @@ Public Class clsCompacta
         Dim i As Integer, j As Integer
 
         For i = 0 To UBound(Ar)
-            If Ar(i) = "" Then
+            If Ar(i).Trim = "" Then
                 For j = i To UBound(Ar)
                     If Not Ar(j).Trim = "" Then
                         Ar(i) = Ar(j).Trim
