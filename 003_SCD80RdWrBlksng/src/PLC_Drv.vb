@@ -347,26 +347,29 @@ Public Class PLC_Drv
     Private Sub COM_DataReceived(ByVal sender As Object, ByVal e As System.IO.Ports.SerialDataReceivedEventArgs) _
         Handles COM.DataReceived
 
-        ' The first byte cancels the overall timeout; each chunk restarts the inter-byte gap.
-        tmrTOut.Enabled = False
-        tmrByte.Stop()
-        Do While COM.BytesToRead <> 0
-            LC.COM.RxBuff.Add(COM.ReadByte())
+        ' The first byte cancels the overall timeout; each chunk restarts the inter-byte gap. The
+        ' buffer is locked, as tmrByte can run AnaRx on another thread while more bytes arrive.
+        SyncLock LC.COM.RxBuff
+            tmrTOut.Enabled = False
+            tmrByte.Stop()
+            Do While COM.BytesToRead <> 0
+                LC.COM.RxBuff.Add(COM.ReadByte())
 
-        Loop
-        ' A full 20-byte frame is analysed at once; shorter or longer input waits for tmrByte and
-        ' then fails the length check.
-        If LC.COM.RxBuff.Count = 20 Then
-            tmrTOut.Stop()
-            AnaRx()
-        Else
-            ' Gap after a partial frame before it is analysed, half the full timeout (37.5 ms in the
-            ' example of SendPLC). Set here, as setting Interval starts again a one-shot timer that
-            ' has run before.
-            tmrByte.Interval = tmrTOut.Interval / 2
-            tmrByte.Start()
+            Loop
+            ' A full 20-byte frame is analysed at once; shorter or longer input waits for tmrByte and
+            ' then fails the length check.
+            If LC.COM.RxBuff.Count = 20 Then
+                tmrTOut.Stop()
+                AnaRx()
+            Else
+                ' Gap after a partial frame before it is analysed, half the full timeout (37.5 ms in the
+                ' example of SendPLC). Set here, as setting Interval starts again a one-shot timer that
+                ' has run before.
+                tmrByte.Interval = tmrTOut.Interval / 2
+                tmrByte.Start()
 
-        End If
+            End If
+        End SyncLock
 
     End Sub
 
@@ -381,8 +384,10 @@ Public Class PLC_Drv
 
     End Sub
     Private Sub tmrByte_Elapsed1(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tmrByte.Elapsed
-        tmrTOut.Stop()
-        AnaRx()
+        SyncLock LC.COM.RxBuff
+            tmrTOut.Stop()
+            AnaRx()
+        End SyncLock
     End Sub
     Private Sub tmrTOut_Elapsed1(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tmrTOut.Elapsed
         tmrByte.Stop()
