@@ -75,38 +75,39 @@ Public Class COM80
         'Leyendo configuracion
         If IO.File.Exists(Ruta + "Blk.cfg") Then
             SR = New IO.StreamReader(Ruta + "Blk.cfg", System.Text.Encoding.Default)
-            Do Until SR.EndOfStream = True
-                S = SR.ReadLine
-                S = S.Trim
-                If S.StartsWith("[") And S.EndsWith("]") Then
-                    S = S.Substring(1, S.Length - 2)
-                    nPLC = CInt(Val(S))
-                Else
-                    L = Split(S, vbTab)
-                    If L.Length >= 6 Then
-                        B = New Str_BlkRd
-                        Modo = CType(3, Modelo_Accion_BloquesRd)
-                        B.nBlk = CInt(Val(L(0)))
+            Using SR
+                Do Until SR.EndOfStream = True
+                    S = SR.ReadLine
+                    S = S.Trim
+                    If S.StartsWith("[") And S.EndsWith("]") Then
+                        S = S.Substring(1, S.Length - 2)
+                        nPLC = CInt(Val(S))
+                    Else
+                        L = Split(S, vbTab)
+                        If L.Length >= 6 Then
+                            B = New Str_BlkRd
+                            Modo = CType(3, Modelo_Accion_BloquesRd)
+                            B.nBlk = CInt(Val(L(0)))
 
-                        ' Only the two low mode bits are kept, so the Leido flag is never restored
-                        ' from the file.
-                        And1 = Val(L(1)) And Modo
-                        If And1 = Modelo_Accion_BloquesRd.Leer_1_vez Then
-                            B.Modo = Modelo_Accion_BloquesRd.Leer_1_vez
-                        ElseIf And1 = Modelo_Accion_BloquesRd.LeerSiempre Then
-                            B.Modo = Modelo_Accion_BloquesRd.LeerSiempre
-                        Else : B.Modo = Modelo_Accion_BloquesRd.NoLeer
+                            ' Only the two low mode bits are kept, so the Leido flag is never restored
+                            ' from the file.
+                            And1 = Val(L(1)) And Modo
+                            If And1 = Modelo_Accion_BloquesRd.Leer_1_vez Then
+                                B.Modo = Modelo_Accion_BloquesRd.Leer_1_vez
+                            ElseIf And1 = Modelo_Accion_BloquesRd.LeerSiempre Then
+                                B.Modo = Modelo_Accion_BloquesRd.LeerSiempre
+                            Else : B.Modo = Modelo_Accion_BloquesRd.NoLeer
+                            End If
+
+                            B.IdPLC = CByte(L(2))
+                            B.ComSet = CInt(L(3))
+                            B.Re_Lect = CInt(L(4))
+                            B.Re_Escr = CInt(L(5))
+                            GL.COM.PLCBlk(nPLC).Add(B)
                         End If
-
-                        B.IdPLC = CByte(L(2))
-                        B.ComSet = CInt(L(3))
-                        B.Re_Lect = CInt(L(4))
-                        B.Re_Escr = CInt(L(5))
-                        GL.COM.PLCBlk(nPLC).Add(B)
                     End If
-                End If
-            Loop
-            SR.Close()
+                Loop
+            End Using
         End If
 
         'Leyendo config del com
