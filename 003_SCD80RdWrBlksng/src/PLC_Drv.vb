@@ -144,7 +144,7 @@ Public Class PLC_Drv
         End Try
         ' Timeout in ms allows 12 bits per byte with a threefold margin, e.g. 20 bytes at 9600
         ' baud gives 20*12*1000*3/9600 = 75 ms. Baudios must be set nonzero before the first send.
-        ToutTx = Bf.Length * 12 * 1000 * 3 * 1 / LC.COM.Baudios
+        ToutTx = Bf.Length * 12 * 1000 * 3 / LC.COM.Baudios
         With tmrTOut
             .Interval = ToutTx
             .Start()
@@ -383,13 +383,13 @@ Public Class PLC_Drv
         RaiseEvent ComErr(PLC_Drv.E_ComEvt.ErrRx)
 
     End Sub
-    Private Sub tmrByte_Elapsed1(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tmrByte.Elapsed
+    Private Sub tmrByte_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tmrByte.Elapsed
         SyncLock LC.COM.RxBuff
             tmrTOut.Stop()
             AnaRx()
         End SyncLock
     End Sub
-    Private Sub tmrTOut_Elapsed1(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tmrTOut.Elapsed
+    Private Sub tmrTOut_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles tmrTOut.Elapsed
         tmrByte.Stop()
         LC.Sts.Ocupado = False
         RaiseEvent ComErr(PLC_Drv.E_ComEvt.TimeOut)
