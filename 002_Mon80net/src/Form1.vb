@@ -4,7 +4,7 @@ Public Class Form1
   Private WithEvents DRV As SCD80_Rd_Wr_Blk_sng.PLC_Drv
   Private EQUs As ClassEQU
 
-  Dim zxc As Integer  'Cuenta tmr motor
+  Dim CuentaMotor As Integer  'Cuenta tmr motor
 
   Private Sub PuertosDisponibles()
     lstPorts.Items.Clear()
@@ -21,7 +21,7 @@ Public Class Form1
     EQUs = New ClassEQU
 
     If lstPorts.Items.Count > 0 Then lstPorts.SelectedIndex = 0
-    lbVer.Text = "Ver. " & Application.ProductVersion.ToString
+    lbVer.Text = "Ver. " & Application.ProductVersion
   End Sub
 
   Private Sub cmdNewMon_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdNewMon.Click
@@ -201,11 +201,9 @@ Public Class Form1
       If IsNothing(Favoritos) Then Favoritos = New List(Of String)
       Favoritos.Clear()
 
-      Dim jj As Boolean
       ' Checks 512 blocks of 16 addresses and records the start of each block that has any named
       ' address: a name at 37 adds "32".
       For i As Integer = 0 To 8191 Step 16
-        jj = False
         For j As Integer = 0 To 15  '16 direcs a revisar
           If EQUs(i + j) <> "" Then
             Favoritos.Add(i.ToString)
@@ -297,8 +295,8 @@ Public Class Form1
 
     End With
 
-    zxc += 1
-    Label1.Text = zxc.ToString & "; "
+    CuentaMotor += 1
+    Label1.Text = CuentaMotor.ToString & "; "
 
     On Error GoTo 0
 

@@ -1,17 +1,12 @@
 Imports System.IO.Ports
 Imports ZedGraph
 Public Class FormBlkMon
-    Inherits Form
 
-    Public Event RemoveMe As RemoveMeEventHandler
-    Public Event GetEQUsFrom As GetEQUsFromEventHandler
-    Public Event CallOnTopAll As CallOnTopAllEventHandler
-    Public Event MainOnTop As MainOnTopEventHandler
+    Public Event RemoveMe(ByVal ID As Long)
+    Public Event GetEQUsFrom(ByVal ID As Long)
+    Public Event CallOnTopAll()
+    Public Event MainOnTop()
     Delegate Sub SubDel()
-    Public Delegate Sub RemoveMeEventHandler(ByVal ID As Long)
-    Public Delegate Sub GetEQUsFromEventHandler(ByVal ID As Long)
-    Public Delegate Sub CallOnTopAllEventHandler()
-    Public Delegate Sub MainOnTopEventHandler()
     Dim Buff() As Byte = New Byte(15) {}
     Dim _Tx() As Byte = New Byte(15) {}
     Dim CellEdited As Boolean
@@ -56,7 +51,7 @@ Public Class FormBlkMon
             grdBlk.Rows.Add()
         Next
         ClearMxMn()
-        Text = "Bloque " & CLng(nmDir.Value \ 16).ToString
+        Text = "Bloque " & (nmDir.Value \ 16).ToString
         ' This width hides the graph. Turning the graph on widens the form to 1024.
         Width = 364
         CLst = New PointPairList
@@ -85,7 +80,7 @@ Public Class FormBlkMon
             nmDir.BackColor = SystemColors.Window
         End If
         ' The title shows the block number, e.g. address 48 gives block 3.
-        Text = "Bloque " & CLng(nmDir.Value \ 16).ToString
+        Text = "Bloque " & (nmDir.Value \ 16).ToString
         Equ2Grid(CInt(nmDir.Value))
         NewDirMNG(CInt(nmDir.Value))
     End Sub
