@@ -35,7 +35,7 @@ Public Class COM80
     ''' </summary>
     Public ReadOnly Property MaxMem() As Integer
         Get
-            Return 8191
+            Return MAX_MEM
         End Get
     End Property
     Public ReadOnly Property MaxPLC() As Integer
@@ -57,7 +57,6 @@ Public Class COM80
         Dim S As String
         Dim SR As IO.StreamReader
         Dim B As Str_BlkRd
-        Dim Modo As Object
         Dim And1 As Object
         Dim nPLC As Integer
         Dim SR_COM As Object
@@ -68,7 +67,7 @@ Public Class COM80
         If Ruta.EndsWith("\") = False Then Ruta = Ruta + "\"
 
         'Limpio la estructura
-        For i = 0 To 7
+        For i = 0 To MAX_PLC
             GL.COM.PLCBlk(i).Clear()
         Next
 
@@ -86,12 +85,11 @@ Public Class COM80
                         L = Split(S, vbTab)
                         If L.Length >= 6 Then
                             B = New Str_BlkRd
-                            Modo = CType(3, Modelo_Accion_BloquesRd)
                             B.nBlk = CInt(Val(L(0)))
 
                             ' Only the two low mode bits are kept, so the Leido flag is never restored
                             ' from the file.
-                            And1 = Val(L(1)) And Modo
+                            And1 = Val(L(1)) And 3
                             If And1 = Modelo_Accion_BloquesRd.Leer_1_vez Then
                                 B.Modo = Modelo_Accion_BloquesRd.Leer_1_vez
                             ElseIf And1 = Modelo_Accion_BloquesRd.LeerSiempre Then
@@ -111,7 +109,7 @@ Public Class COM80
         End If
 
         'Leyendo config del com
-        For i = 0 To 7
+        For i = 0 To MAX_COM
             GL.Ports(i).Baudios = 4800
             GL.Ports(i).Port = 1
             GL.Ports(i).PortPLC = "A"
@@ -150,7 +148,7 @@ Public Class COM80
         'Grabando info de los bloques
         If IO.File.Exists(Ruta + "Blk.cfg") Then IO.File.Delete(Ruta + "Blk.cfg")
         SW = New IO.StreamWriter(Ruta + "Blk.cfg", False, System.Text.Encoding.Default)
-        For i = 0 To 7
+        For i = 0 To MAX_PLC
             SW.WriteLine("[" + i.ToString + "]")
             Max = GL.COM.PLCBlk(i).Count - 1
             For j = 0 To Max
@@ -168,7 +166,7 @@ Public Class COM80
 
         'Grabando info de los com
         SW = New IO.StreamWriter(Ruta + "COM.cfg", False, System.Text.Encoding.Default)
-        For i = 0 To 7
+        For i = 0 To MAX_COM
             S = i.ToString + vbTab
             S += GL.Ports(i).Port.ToString + vbTab
             S += GL.Ports(i).Baudios.ToString + vbTab
@@ -191,7 +189,7 @@ Public Class COM80
 
         frmCfg = New formCfg
         ' One row per 16-byte block, so 512 rows cover addresses 0 to 8191.
-        For i = 0 To 511
+        For i = 0 To MAX_BLK
             Nvo = New DataGridViewRow
             frmCfg.dgvBLKs.Rows.Add(Nvo)
             frmCfg.dgvBLKs.Rows(i).Cells(0).Value = i
@@ -206,7 +204,7 @@ Public Class COM80
         CmbModo.items.add([Enum].GetName(GetType(Modelo_Accion_BloquesRd), Modelo_Accion_BloquesRd.NoLeer))
         CmbModo.items.add([Enum].GetName(GetType(Modelo_Accion_BloquesRd), Modelo_Accion_BloquesRd.LeerSiempre))
         CmbModo.items.add([Enum].GetName(GetType(Modelo_Accion_BloquesRd), Modelo_Accion_BloquesRd.Leer_1_vez))
-        For i = 0 To 7
+        For i = 0 To MAX_COM
             COMs.items.add((i + 1).ToString)
         Next
 
@@ -219,7 +217,7 @@ Public Class COM80
         DGVC = New DataGridViewComboBoxCell
 
         ' Each row gets a clone, so every row's combo holds its own value.
-        For i = 0 To 511
+        For i = 0 To MAX_BLK
             DGVC = CmbModo.clone
             DGVC.value = [Enum].GetName(GetType(Modelo_Accion_BloquesRd), Modelo_Accion_BloquesRd.NoLeer)
             frmCfg.dgvBLKs.Rows(i).Cells(1) = DGVC
@@ -284,14 +282,14 @@ Public Class COM80
     ''' </summary>
     Public Function LeerByte(ByVal nPLC As Integer, ByVal Direcc As Integer) As Byte
         nPLC -= 1
-        If nPLC > 7 Or nPLC < 0 Then Return 0
-        If Direcc > 8191 Then Return 0
+        If nPLC > MAX_PLC Or nPLC < 0 Then Return 0
+        If Direcc > MAX_MEM Then Return 0
         Return GL.MEM(nPLC).Rd(Direcc).Valor
     End Function
     Public Function LeerByteSts(ByVal nPLC As Integer, ByVal Direcc As Integer) As Boolean
         nPLC -= 1
-        If nPLC > 7 Or nPLC < 0 Then Return False
-        If Direcc > 8191 Then Return False
+        If nPLC > MAX_PLC Or nPLC < 0 Then Return False
+        If Direcc > MAX_MEM Then Return False
         If GL.MEM(nPLC).Rd(Direcc).Sts = Modelo_BuenoMalo.Bueno Then Return True
         Return False
     End Function
@@ -301,7 +299,7 @@ Public Class COM80
     ''' </summary>
     Public Function Leer16(ByVal nPLC As Integer, ByVal Direcc As Integer) As Short
         nPLC -= 1
-        If nPLC > 7 Or nPLC < 0 Then Return 0
+        If nPLC > MAX_PLC Or nPLC < 0 Then Return 0
         If Direcc > 8190 Then Return 0
         Dim U As Modelo_Union
         U.Byte0 = GL.MEM(nPLC).Rd(Direcc).Valor
@@ -315,7 +313,7 @@ Public Class COM80
     ''' </summary>
     Public Function Leer16Sts(ByVal nPLC As Integer, ByVal Direcc As Integer) As Boolean
         nPLC -= 1
-        If nPLC > 7 Or nPLC < 0 Then Return False
+        If nPLC > MAX_PLC Or nPLC < 0 Then Return False
         If Direcc > 8190 Then Return False
         Dim B As Boolean
 
@@ -522,7 +520,7 @@ Public Class COM80
 
         If GL.Sts.ComunicacionActiva = False Then Return False
 
-        If Direcc > 8191 Or Direcc < 0 Then Return False
+        If Direcc > MAX_MEM Or Direcc < 0 Then Return False
 
 
         GL.MEM(nPLC).Wr(Direcc).Valor = Dato
@@ -552,12 +550,11 @@ Public Class COM80
 
         Dim Cl As Object
         Dim i As Integer
-        Dim And15 As Integer
         Dim RD As Str_BlkRd
 
         Cl = New DataGridViewComboBoxCell
         With frmCfg.dgvBLKs
-            For i = 0 To 511
+            For i = 0 To MAX_BLK
                 Cl = .Rows(i).Cells(1)
                 Cl.value = [Enum].GetName(GetType(Modelo_Accion_BloquesRd), Modelo_Accion_BloquesRd.NoLeer)
                 .Rows(i).Cells(2).Value = "1"
@@ -566,10 +563,9 @@ Public Class COM80
                 .Rows(i).Cells(5).value = "1"
             Next
 
-            And15 = 3
             For i = 0 To GL.COM.PLCBlk(nPLC).Count - 1
                 RD = GL.COM.PLCBlk(nPLC)(i)
-                .Item(1, RD.nBlk).Value = [Enum].GetName(GetType(Modelo_Accion_BloquesRd), RD.Modo And And15)
+                .Item(1, RD.nBlk).Value = [Enum].GetName(GetType(Modelo_Accion_BloquesRd), RD.Modo And 3)
 
 
                 .Item(2, RD.nBlk).Value = RD.IdPLC
@@ -599,11 +595,11 @@ Public Class COM80
     ''' once and keeps the order of its first write.
     ''' </summary>
     Private Sub AddBlkWr(ByVal nPLC As Integer, ByVal Direcc As Integer)
-        Dim Int512 As Integer
+        Dim nBlk As Integer
 
-        Int512 = Direcc \ 16
-        If GL.COM.Blk2Wr(nPLC).IndexOf(Int512) < 0 Then
-            GL.COM.Blk2Wr(nPLC).Add(Int512)
+        nBlk = Direcc \ 16
+        If GL.COM.Blk2Wr(nPLC).IndexOf(nBlk) < 0 Then
+            GL.COM.Blk2Wr(nPLC).Add(nBlk)
         End If
 
     End Sub
@@ -615,13 +611,13 @@ Public Class COM80
     Private Sub BarridoCfg()
         Dim nPLC_Aux As Integer
         Dim Iaux As Integer
-        Dim Int512 As Integer
+        Dim nWPLC As Integer
         Dim TOut As Integer
         Dim Hay As Boolean
 
-        Dim B, b2 As Str_BlkRd
+        Dim B As Str_BlkRd
 
-        'Se esta re-configurando? salir de inmediato y apagar la mÃ¡quina de estados
+        'Se esta re-configurando? salir de inmediato y apagar la máquina de estados
         'para que empiece cuando configuremos... 
         If GL.Sts.ReconfigurandoCfg = True Then
             TmrDoEvents.Start()
@@ -630,7 +626,7 @@ Public Class COM80
         'Analizamos si hay alguna escritura pendiente en vez de que haya que leer...
         If GL.Sts.COM.WrPendiente = True Then
 
-            For nPLC_Aux = 0 To 7
+            For nPLC_Aux = 0 To MAX_PLC
                 If GL.COM.Blk2Wr(nPLC_Aux).Count <> 0 Then
                     GL.Sts.COM.nWPLC = nPLC_Aux
                     Exit For
@@ -639,7 +635,7 @@ Public Class COM80
 
             ' The loop runs past 7 only when no controller has queued blocks, so the pending flag
             ' is dropped.
-            If nPLC_Aux > 7 Then
+            If nPLC_Aux > MAX_PLC Then
                 GL.Sts.COM.WrPendiente = False
                 TmrDoEvents.Start()
                 Exit Sub
@@ -647,25 +643,25 @@ Public Class COM80
 
             If GL.COM.Blk2Wr(nPLC_Aux).Count <> 0 Then
 
-                Int512 = GL.Sts.COM.nWPLC
+                nWPLC = GL.Sts.COM.nWPLC
                 Iaux = -1
 
-                For nPLC_Aux = 0 To GL.COM.PLCBlk(Int512).Count - 1
+                For nPLC_Aux = 0 To GL.COM.PLCBlk(nWPLC).Count - 1
 
-                    B = GL.COM.PLCBlk(Int512)(nPLC_Aux)
-                    If B.nBlk = GL.COM.Blk2Wr(Int512)(0) Then Iaux = nPLC_Aux
+                    B = GL.COM.PLCBlk(nWPLC)(nPLC_Aux)
+                    If B.nBlk = GL.COM.Blk2Wr(nWPLC)(0) Then Iaux = nPLC_Aux
                 Next
 
                 GL.Sts.COM.WItem = Iaux
                 ' A queued block with no matching entry in PLCBlk has no controller id or port
                 ' set, so it is dropped unsent.
                 If Iaux = -1 Then
-                    GL.COM.Blk2Wr(Int512).RemoveAt(0)
+                    GL.COM.Blk2Wr(nWPLC).RemoveAt(0)
                     TmrDoEvents.Start()
                     Exit Sub
                 End If
 
-                EmpaquetaWr(Int512, Iaux)
+                EmpaquetaWr(nWPLC, Iaux)
 
                 ' Reply timeout in milliseconds. 480000 / 4800 baud gives 100; 480000 / 9600 gives
                 ' 50.
@@ -686,7 +682,7 @@ Public Class COM80
                 Hay = False
 
                 GL.Sts.COM.nPLC += 1
-                If GL.Sts.COM.nPLC > 7 Then
+                If GL.Sts.COM.nPLC > MAX_PLC Then
                     GL.Sts.COM.nPLC = 0
                     GL.Sts.COM.Item = 0
                     TmrDoEvents.Start()
@@ -703,11 +699,10 @@ Public Class COM80
             B = GL.COM.PLCBlk(GL.Sts.COM.nPLC)(GL.Sts.COM.Item)
             ' A block read once stays skipped after AsumeRx has set its Leido bit.
             If (B.Modo And Modelo_Accion_BloquesRd.Leer_1_vez) = Modelo_Accion_BloquesRd.Leer_1_vez Then
-                'Si es de modo lectura 1 vez, entonces miro si 'ya estÃ¡ leido.
+                'Si es de modo lectura 1 vez, entonces miro si 'ya está leido.
 
 
-                b2 = GL.COM.PLCBlk(GL.Sts.COM.nPLC)(GL.Sts.COM.Item)
-                If (b2.Modo And Modelo_Accion_BloquesRd.Leido) = Modelo_Accion_BloquesRd.Leido Then
+                If (B.Modo And Modelo_Accion_BloquesRd.Leido) = Modelo_Accion_BloquesRd.Leido Then
 
                     GL.Sts.COM.Sts = Modelo_Sts_TxRx.Nada
                     GoToNext()
@@ -945,7 +940,7 @@ Public Class COM80
         If Er = True Then
             GL.Sts.COM.CntIntentosRx(nPLC, nIt) += 1
 
-            'Me fijo si supero los intentos, si superÃ³ pongo mala la conexiÃ³n de los bytes
+            'Me fijo si supero los intentos, si superó pongo mala la conexión de los bytes
             If GL.Sts.COM.CntIntentosRx(nPLC, nIt) > GL.COM.PLCBlk(nPLC)(nIt).Re_Lect Then
                 b2 = GL.COM.PLCBlk(nPLC)(nIt)
                 Addr = b2.nBlk * 16
@@ -964,13 +959,11 @@ Public Class COM80
             Next
             GL.Sts.COM.CntIntentosRx(nPLC, nIt) = 0
 
-            b2 = GL.COM.PLCBlk(nPLC)(nIt)
             ' Every block with a non-zero mode gets the Leido bit, but only Leer_1_vez blocks
             ' check it.
             If (b2.Modo And &HFFFFFFFF) <> 0 Then
                 B = GL.COM.PLCBlk(nPLC)(nIt)
 
-                b2 = GL.COM.PLCBlk(nPLC)(nIt)
                 B.Modo = b2.Modo Or Modelo_Accion_BloquesRd.Leido
                 GL.COM.PLCBlk(nPLC)(nIt) = B
             End If
@@ -997,7 +990,7 @@ Public Class COM80
         If Er = True Then
             GL.Sts.COM.CntIntentosTx(nPLC, nIt) += 1
 
-            'Me fijo si supero los intentos, si superÃ³ pongo mala la conexiÃ³n de los bytes
+            'Me fijo si supero los intentos, si superó pongo mala la conexión de los bytes
             If GL.Sts.COM.CntIntentosTx(nPLC, nIt) > GL.COM.PLCBlk(nPLC)(nIt).Re_Escr Then
 
                 Addr = GL.COM.PLCBlk(nPLC)(nIt).nBlk * 16
@@ -1019,7 +1012,7 @@ Public Class COM80
 
             ' The pending flag is cleared only when the queues of all eight controllers are empty.
             Addr = 0
-            For i = 0 To 7
+            For i = 0 To MAX_PLC
                 Addr += GL.COM.Blk2Wr(i).Count
             Next
 
@@ -1039,7 +1032,7 @@ Public Class COM80
             GL.Sts.COM.Item = 0
             GL.Sts.COM.nPLC += 1
 
-            If GL.Sts.COM.nPLC > 7 Then GL.Sts.COM.nPLC = 0
+            If GL.Sts.COM.nPLC > MAX_PLC Then GL.Sts.COM.nPLC = 0
         End If
 
     End Sub

@@ -12,7 +12,7 @@ Public Class formCfg
         ' Set while the lists are filled, because assigning SelectedIndex fires the change
         ' handlers, which would otherwise raise events and mark changes during load.
         Locked = True
-        For i As Integer = 0 To 7
+        For i As Integer = 0 To MAX_PLC
             cbNPLC.Items.Add((i + 1).ToString)
             cbComSet.Items.Add((i + 1).ToString)
         Next
